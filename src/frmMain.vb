@@ -233,7 +233,7 @@ Public Class frmMain
 
     Private Sub btiUninstall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btiUninstall.Click
 
-        If MessageBox.Show("Are you sure to uninstall the selected Windows Store apps?", My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+        If MessageBox.Show("Are you sure to uninstall the selected Windows Store apps?", My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
 
             BarToolbar.Enabled = False
             BarOther.Enabled = False
@@ -297,7 +297,7 @@ Public Class frmMain
 
     Private Sub btiDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btiDelete.Click
 
-        If MessageBox.Show("Are you sure to delete the selected Windows Store apps?", My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+        If MessageBox.Show("Are you sure to delete the selected Windows Store apps?", My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
 
             BarToolbar.Enabled = False
             BarOther.Enabled = False
@@ -440,7 +440,7 @@ Public Class frmMain
         ColorDialog1.AnyColor = False
         ColorDialog1.SolidColorOnly = True
         ColorDialog1.Color = livPackets.BackColor
-        If ColorDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If ColorDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             livPackets.BackColor = ColorDialog1.Color
             BackgroundColor = ColorDialog1.Color
         End If
