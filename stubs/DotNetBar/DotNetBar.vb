@@ -139,12 +139,6 @@ Public Class SubItemsCollection
         Changed()
     End Sub
 
-    Protected Overrides Sub RemoveItem(index As Integer)
-        Me(index).SetParent(Nothing)
-        MyBase.RemoveItem(index)
-        Changed()
-    End Sub
-
     Protected Overrides Sub ClearItems()
         For Each item As BaseItem In Me
             item.SetParent(Nothing)

@@ -184,3 +184,17 @@ Public Class Harness
     End Sub
 
 End Class
+
+''' <summary>A test class whose packages a Harness lays out and removes.</summary>
+Public MustInherit Class PackageTests
+    Implements IDisposable
+
+    Protected Const Notes As String = "Contoso.Notes_1.2.3.4_x64__abcd1234efgh"
+    Protected Const Left As String = "Old.Game_1.0.0.0_neutral__zzzz9999"
+    Protected ReadOnly h As New Harness
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        h.Dispose()
+    End Sub
+
+End Class

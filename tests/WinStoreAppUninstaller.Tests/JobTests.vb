@@ -2,16 +2,9 @@ Imports WinStoreAppUninstaller.Module_Other
 
 ''' <summary>One test for each job in JOBS.md, run through frmMain as the program joins it.</summary>
 Public Class JobTests
-    Implements IDisposable
+    Inherits PackageTests
 
-    Private Const Notes As String = "Contoso.Notes_1.2.3.4_x64__abcd1234efgh"
     Private Const Photos As String = "Microsoft.Photos_2.0.0.0_x86__8wekyb3d8bbwe"
-    Private Const Left As String = "Old.Game_1.0.0.0_neutral__zzzz9999"
-    Private ReadOnly h As New Harness
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        h.Dispose()
-    End Sub
 
     ''' <summary>The rows' names, sorted unless the list's order is asked for: each load flips it.</summary>
     Private Shared Function Names(form As frmMain, Optional inListOrder As Boolean = False) As String()

@@ -3,15 +3,7 @@ Imports ColumnType = WinStoreAppUninstaller.Module_Other.clsListViewItemSorter.e
 
 ''' <summary>The rules that the jobs rest on.</summary>
 Public Class RuleTests
-    Implements IDisposable
-
-    Private Const Notes As String = "Contoso.Notes_1.2.3.4_x64__abcd1234efgh"
-    Private Const Left As String = "Old.Game_1.0.0.0_neutral__zzzz9999"
-    Private ReadOnly h As New Harness
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        h.Dispose()
-    End Sub
+    Inherits PackageTests
 
     ''' <summary>Reaches the shared sort direction, to start from none.</summary>
     Private Class ClearableSorter
