@@ -327,8 +327,6 @@ Module Module_Other
                     Dim dItem2 As Double
 
                     Try
-                        dItem1 = CDbl(sItem1)
-
                         'This line may rise an exception if convertions fails: ---------------------------------
                         dItem1 = Double.Parse(sItem1, m_oCulture.NumberFormat)
                         'This line may rise an exception if convertions fails: ---------------------------------
@@ -435,7 +433,7 @@ Module Module_Other
             Dim ContainsString As String = ""
             ' When the key is missing, OpenSubKey returns Nothing. The exception is swallowed and
             ' the default LargeIcon is used.
-            Try : ContainsString = CStr(Registry.CurrentUser.OpenSubKey(STRegLocation).GetValue("ListViewMode", "")) : Catch ex As Exception : End Try
+            Try : Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(STRegLocation) : ContainsString = CStr(key.GetValue("ListViewMode", "")) : End Using : Catch ex As Exception : End Try
 
             Select Case ContainsString
                 Case "Details"
@@ -450,7 +448,7 @@ Module Module_Other
         Set(ByVal value As ViewMode)
             ' The enum member name is stored as text and matched by name in the getter, so
             ' renaming a member makes the saved setting fall back to LargeIcon.
-            Try : Registry.CurrentUser.CreateSubKey(STRegLocation).SetValue("ListViewMode", value.ToString) : Catch ex As Exception : End Try
+            Try : Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(STRegLocation) : key.SetValue("ListViewMode", value.ToString) : End Using : Catch ex As Exception : End Try
         End Set
     End Property
 

@@ -53,6 +53,7 @@ Public Class WinStoreApps
                     ' icon in the other.
                     SmallIconImageList.Images.Add(LlittleIcon)
                     LargeIconImageList.Images.Add(LlittleIcon)
+                    LlittleIcon.Dispose()
                     NewItem.ImageIndex = SmallIconImageList.Images.Count - 1
                 Else
                     ' With no logo, the shared default image at index 0 is used.
@@ -70,6 +71,7 @@ Public Class WinStoreApps
             Dim keyPackageInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Local Settings\Software\Microsoft\Windows\CurrentVersion\AppModel\Repository\Packages\" & AppFullName)
             If keyPackageInfo Is Nothing = False Then
                 Dim DisplayNameValue As String = CStr(keyPackageInfo.GetValue("DisplayName", ""))
+                keyPackageInfo.Close()
                 If DisplayNameValue <> "" Then
                     ' A leading "@" marks an indirect resource string that must be resolved rather
                     ' than shown.
@@ -87,12 +89,16 @@ Public Class WinStoreApps
 
     Private Function GetAppDescription(ByVal AppFullName As String) As String
         Try
-            Dim keyAppInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Extensions\ContractId\Windows.Launch\PackageId\" & AppFullName & "\ActivatableClassId")
-            ' A missing key leaves keyAppInfo as Nothing, and the exception is caught and yields
-            ' "". Only the first application under the package is read.
-            Dim keyAppSubNames As String() = keyAppInfo.GetSubKeyNames
-            Dim keyAppName As String = keyAppSubNames(0)
-            Dim DescriptionValue As String = CStr(keyAppInfo.OpenSubKey(keyAppName).GetValue("Description", ""))
+            Dim DescriptionValue As String = ""
+            Using keyAppInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Extensions\ContractId\Windows.Launch\PackageId\" & AppFullName & "\ActivatableClassId")
+                ' A missing key leaves keyAppInfo as Nothing, and the exception is caught and yields
+                ' "". Only the first application under the package is read.
+                Dim keyAppSubNames As String() = keyAppInfo.GetSubKeyNames
+                Dim keyAppName As String = keyAppSubNames(0)
+                Using keyApp As Microsoft.Win32.RegistryKey = keyAppInfo.OpenSubKey(keyAppName)
+                    DescriptionValue = CStr(keyApp.GetValue("Description", ""))
+                End Using
+            End Using
             If DescriptionValue <> "" Then
                 If DescriptionValue.StartsWith("@") = True Then
                     Return W8MPCL.GetResourceStringFromFile.GetResourceFromIndirectString(DescriptionValue)
@@ -107,10 +113,14 @@ Public Class WinStoreApps
 
     Private Function GetAppVendor(ByVal AppFullName As String) As String
         Try
-            Dim keyAppInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Extensions\ContractId\Windows.Launch\PackageId\" & AppFullName & "\ActivatableClassId")
-            Dim keyAppSubNames As String() = keyAppInfo.GetSubKeyNames
-            Dim keyAppName As String = keyAppSubNames(0)
-            Dim VendorValue As String = CStr(keyAppInfo.OpenSubKey(keyAppName).GetValue("Vendor", ""))
+            Dim VendorValue As String = ""
+            Using keyAppInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Extensions\ContractId\Windows.Launch\PackageId\" & AppFullName & "\ActivatableClassId")
+                Dim keyAppSubNames As String() = keyAppInfo.GetSubKeyNames
+                Dim keyAppName As String = keyAppSubNames(0)
+                Using keyApp As Microsoft.Win32.RegistryKey = keyAppInfo.OpenSubKey(keyAppName)
+                    VendorValue = CStr(keyApp.GetValue("Vendor", ""))
+                End Using
+            End Using
             If VendorValue <> "" Then
                 If VendorValue.StartsWith("@") = True Then
                     Return W8MPCL.GetResourceStringFromFile.GetResourceFromIndirectString(VendorValue)
@@ -125,10 +135,14 @@ Public Class WinStoreApps
 
     Public Function GetAppLogoFileName(ByVal AppFullName As String, ByVal AppFolderPath As String) As String
         Try
-            Dim keyAppInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Extensions\ContractId\Windows.Launch\PackageId\" & AppFullName & "\ActivatableClassId")
-            Dim keyAppSubNames As String() = keyAppInfo.GetSubKeyNames
-            Dim keyAppName As String = keyAppSubNames(0)
-            Dim LogoFileName As String = CStr(keyAppInfo.OpenSubKey(keyAppName).GetValue("Icon", ""))
+            Dim LogoFileName As String = ""
+            Using keyAppInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Extensions\ContractId\Windows.Launch\PackageId\" & AppFullName & "\ActivatableClassId")
+                Dim keyAppSubNames As String() = keyAppInfo.GetSubKeyNames
+                Dim keyAppName As String = keyAppSubNames(0)
+                Using keyApp As Microsoft.Win32.RegistryKey = keyAppInfo.OpenSubKey(keyAppName)
+                    LogoFileName = CStr(keyApp.GetValue("Icon", ""))
+                End Using
+            End Using
             If LogoFileName <> "" Then
                 Dim LogoFileNameTemp As String = System.Text.RegularExpressions.Regex.Split(LogoFileName, "/Files/")(1)
                 If LogoFileNameTemp <> "" Then
@@ -172,6 +186,7 @@ Public Class WinStoreApps
                                                                                                                         End Function)
         '等候事件重置
         CompletedEvent.WaitOne()
+        CompletedEvent.Close()
         If depOperation.Status = AsyncStatus.Error Then
             Dim deploymentResult As DeploymentResult = depOperation.GetResults
             If ShowResult = True Then

@@ -197,7 +197,7 @@ Public Class frmMain
                 ' Column 9 holds megabytes as text and is converted to bytes, e.g. "12.5" gives
                 ' 13,107,200. An empty or non-numeric cell throws, and the whole total then shows
                 ' as an empty string.
-                SizeTotal = SizeTotal + (CSng(itmLV.SubItems(9).Text) * 1024 * 1024)
+                SizeTotal = SizeTotal + (Single.Parse(itmLV.SubItems(9).Text, Globalization.CultureInfo.InvariantCulture) * 1024 * 1024)
             Next
             Return FormatUnit.GetFormatedGB(SizeTotal) & " GB"
         Catch ex As Exception

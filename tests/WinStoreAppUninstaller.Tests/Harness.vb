@@ -129,6 +129,17 @@ Public Class Harness
         ClickOn(item.ListView)
     End Sub
 
+    ''' <summary>Runs the action with the user's locale set to the named culture.</summary>
+    Public Shared Sub InCulture(name As String, action As Action)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     Public Shared Function Invoke(target As Object, method As String, ParamArray args As Object()) As Object
         Return target.GetType().GetMethod(method, AllInstance).Invoke(target, args)
     End Function

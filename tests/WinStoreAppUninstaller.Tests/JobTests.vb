@@ -46,6 +46,8 @@ Public Class JobTests
         Assert.Contains("Description: Takes notes" & Environment.NewLine, notesRow.ToolTipText)
         Assert.DoesNotContain("Advise", notesRow.ToolTipText)
         Assert.Equal("Total Windows Store apps (Count: 2; Size: 0 GB)", form.LIStatus2.Text)
+        Harness.InCulture("fr-FR", Sub() Harness.Click(form, "Refresh"))
+        Assert.Equal("Total Windows Store apps (Count: 2; Size: 0 GB)", form.LIStatus2.Text)
         Assert.Empty(Application.OpenForms.OfType(Of frmInitializing)())
     End Sub
 
@@ -143,7 +145,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job09_SortByAColumnReversesAndIsSaved()
-        h.Package(Notes, "Notes", 2 * 1048576)
+        h.Package(Notes, "Notes", 1572864)
         h.Package(Photos, "Photos", 10 * 1048576)
         h.Package("Zune.Music_1.0.0.0_x64__abcd1234efgh", "Music", 524288)
         Dim form As frmMain = h.Open()
@@ -156,8 +158,11 @@ Public Class JobTests
         Assert.Contains(String.Join(",", first), {"Music,Notes,Photos", "Photos,Notes,Music"})
         Assert.Equal(first.Reverse(), second)
         Assert.Equal(9, SortColumnID)
+        ' The sizes are written with "." whatever the user's locale, here one with a decimal comma.
+        Harness.InCulture("fr-FR", Sub() Harness.Click(form, "Sort", "Size (MB)"))
+        Assert.Equal(first, Names(form, True))
         form.Close()
-        Assert.Equal(second, Names(h.Open(), True))
+        Assert.Equal(first, Names(h.Open(), True))
     End Sub
 
     <Fact>
@@ -179,7 +184,8 @@ Public Class JobTests
         Dim form As frmMain = h.Open()
         form.txtFind.Text = "NOTE"
         Assert.Equal("2", form.lblFound.Text)
-        Assert.Equal({"Notes"}, form.livPackets.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        ' The first match in the list's order is selected.
+        Assert.Equal({Names(form, True).First(Function(n) n.Contains("Note"))}, form.livPackets.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text))
     End Sub
 
     <Fact>
