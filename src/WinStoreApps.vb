@@ -47,13 +47,13 @@ Public Class WinStoreApps
                 Else
                     NewItem.Group = ListViewName.Groups(1)
                 End If
-                Dim LlittleIcon As Image = GetAppLogoImage(Packet.Id.FullName, Packet.InstalledLocation.Path)
-                If LlittleIcon IsNot Nothing Then
+                Dim LogoImage As Image = GetAppLogoImage(Packet.Id.FullName, Packet.InstalledLocation.Path)
+                If LogoImage IsNot Nothing Then
                     ' The icon is added to both lists together so an index in one matches the same
                     ' icon in the other.
-                    SmallIconImageList.Images.Add(LlittleIcon)
-                    LargeIconImageList.Images.Add(LlittleIcon)
-                    LlittleIcon.Dispose()
+                    SmallIconImageList.Images.Add(LogoImage)
+                    LargeIconImageList.Images.Add(LogoImage)
+                    LogoImage.Dispose()
                     NewItem.ImageIndex = SmallIconImageList.Images.Count - 1
                 Else
                     ' With no logo, the shared default image at index 0 is used.
@@ -69,7 +69,7 @@ Public Class WinStoreApps
         Try
             ' If the key is absent, OpenSubKey returns Nothing and the name falls back to "".
             Dim keyPackageInfo As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("Local Settings\Software\Microsoft\Windows\CurrentVersion\AppModel\Repository\Packages\" & AppFullName)
-            If keyPackageInfo Is Nothing = False Then
+            If keyPackageInfo IsNot Nothing Then
                 Dim DisplayNameValue As String = CStr(keyPackageInfo.GetValue("DisplayName", ""))
                 keyPackageInfo.Close()
                 If DisplayNameValue <> "" Then
@@ -148,8 +148,7 @@ Public Class WinStoreApps
                 If LogoFileNameTemp <> "" Then
                     LogoFileNameTemp = LogoFileNameTemp.Replace("/", "\")
                     LogoFileNameTemp = LogoFileNameTemp.Replace("}", "")
-                    Dim LogoFullPath_rnd As String = AppFolderPath & "\" & LogoFileNameTemp
-                    Return LogoFullPath_rnd
+                    Return AppFolderPath & "\" & LogoFileNameTemp
                 End If
             End If
         Catch ex As Exception
