@@ -244,23 +244,23 @@ Module Module_Other
             Dim nDiff As Integer
             Dim sChar1 As String
             Dim sChar2 As String
-            Dim iBlub As Integer
-            Dim bDummy As Boolean = (m_nCompareMethod = CompareMethod.Text)
+            Dim iPos As Integer
+            Dim bIgnoreCase As Boolean = (m_nCompareMethod = CompareMethod.Text)
 
-            For iBlub = 1 To Len(sTxt1)
-                sChar1 = Mid(sTxt1, iBlub, 1)
-                sChar2 = Mid(sTxt2, iBlub, 1)
+            For iPos = 1 To Len(sTxt1)
+                sChar1 = Mid(sTxt1, iPos, 1)
+                sChar2 = Mid(sTxt2, iPos, 1)
 
-                nDiff = String.Compare(sChar1, sChar2, bDummy, oCulture)
+                nDiff = String.Compare(sChar1, sChar2, bIgnoreCase, oCulture)
 
                 If (nDiff <> 0) Then
                     Return CType(nDiff, enuCompareResult)
                 End If
 
             Next
-            ' After the loop, iBlub is Len(sTxt1)+1. Anything left in sTxt2 means sTxt1 is a
+            ' After the loop, iPos is Len(sTxt1)+1. Anything left in sTxt2 means sTxt1 is a
             ' prefix of it. For example, "ab" against "abc" leaves "c", so the first is smaller.
-            If (Len(Mid(sTxt2, iBlub)) > 0) Then
+            If (Len(Mid(sTxt2, iPos)) > 0) Then
                 Return enuCompareResult.FirstIsSmallerThanSecond
             Else
                 Return enuCompareResult.FirstIsEqualToSecond
@@ -430,12 +430,12 @@ Module Module_Other
     End Enum
     Public Property ListViewMode() As ViewMode
         Get
-            Dim ContainsString As String = ""
+            Dim ModeName As String = ""
             ' When the key is missing, OpenSubKey returns Nothing. The exception is swallowed and
             ' the default LargeIcon is used.
-            Try : Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(STRegLocation) : ContainsString = CStr(key.GetValue("ListViewMode", "")) : End Using : Catch ex As Exception : End Try
+            Try : Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(STRegLocation) : ModeName = CStr(key.GetValue("ListViewMode", "")) : End Using : Catch ex As Exception : End Try
 
-            Select Case ContainsString
+            Select Case ModeName
                 Case "Details"
                     Return ViewMode.Details
                 Case "List"

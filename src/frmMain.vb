@@ -154,16 +154,16 @@ Public Class frmMain
         'Reset sort submenu
         btiSortItems.SubItems.Clear()
 
-        Dim controlID As Integer
+        Dim ColumnIndex As Integer
         Dim BISortItems As DevComponents.DotNetBar.ButtonItem
         ' Only these columns are offered for sorting: Display Name, Version, Vendor, Size and
         ' Created Date. Each menu item is named "BISort" plus its column index.
-        Dim iHidden As Integer() = {0, 5, 7, 9, 10}
+        Dim SortableColumns As Integer() = {0, 5, 7, 9, 10}
 
-        For Each controlID In iHidden
-            BISortItems = New DevComponents.DotNetBar.ButtonItem("BISort" & CStr(controlID), livPackets.Columns(controlID).Text)
+        For Each ColumnIndex In SortableColumns
+            BISortItems = New DevComponents.DotNetBar.ButtonItem("BISort" & CStr(ColumnIndex), livPackets.Columns(ColumnIndex).Text)
             btiSortItems.SubItems.Add(BISortItems)
-            If controlID = SortColumnID Then
+            If ColumnIndex = SortColumnID Then
                 BISortItems.Checked = True
                 ' Reapplies the sort saved from the last run.
                 clsListViewItemSorter.SortListView(livPackets, SortColumnID, LastSortOrder)
@@ -305,17 +305,17 @@ Public Class frmMain
 
             If Not livPackets.CheckBoxes Then
 
-                Dim Contiune As Boolean = True
+                Dim ContinueDelete As Boolean = True
 
                 ' Deleting an installed app's folder asks for a second confirmation. Answering No
                 ' leaves the row untouched.
                 If livPackets.SelectedItems(0).Group Is livPackets.Groups(0) Then
                     If MessageBox.Show("Using only the delete function when you cannot uninstall it, contiune?", My.Application.Info.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = MsgBoxResult.No Then
-                        Contiune = False
+                        ContinueDelete = False
                     End If
                 End If
 
-                If Contiune Then
+                If ContinueDelete Then
 
                     Me.Cursor = Cursors.WaitCursor
 
